@@ -10,11 +10,11 @@ Module modMain
 
 		If File.Exists(Application.StartupPath & "\MentationsNew.exe") = True Then
 			Try
-				' The old executable is deleted first because Rename fails when the target exists;
+				' The new version is copied over the old one before it is deleted, so a failed swap leaves a program;
 				' File.Delete raises no error if it is already gone.
-				File.Delete(Application.StartupPath & "\Mentations.exe")
+				File.Copy(Application.StartupPath & "\MentationsNew.exe", Application.StartupPath & "\Mentations.exe", True)
 				Application.DoEvents()
-				Microsoft.VisualBasic.Rename(Application.StartupPath & "\MentationsNew.exe", Application.StartupPath & "\Mentations.exe")
+				File.Delete(Application.StartupPath & "\MentationsNew.exe")
 				Application.DoEvents()
 			Catch exIO As IOException
 				MessageBox.Show("Please reboot your system in order to use the new version of Mentations.", Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
